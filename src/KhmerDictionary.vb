@@ -16,7 +16,7 @@ Public Class KhmerDictionary
         Try
             ' The path is built from the process working directory, so the Dictionary folder must
             ' sit under whatever directory the program was started from.
-            initialDictionary(Environment.CurrentDirectory + "\Dictionary\chAndRoDictionary.talritec")
+            initialDictionary(Environment.CurrentDirectory + "/Dictionary/chAndRoDictionary.talritec")
         Catch ex As Exception
 
             ' Only the message survives this rewrap; the original exception type and stack trace

@@ -18,9 +18,9 @@ Public Class MeltaBex
         Try
             khDictionary = New KhmerDictionary
 
-            PlaceNames = New OtherCompound(Environment.CurrentDirectory + "\Dictionary\places.talritec")
-            OrgNames = New OtherCompound(Environment.CurrentDirectory + "\Dictionary\organizations.talritec")
-            RomanNames = New OtherCompound(Environment.CurrentDirectory + "\Dictionary\romanNames.talritec")
+            PlaceNames = New OtherCompound(Environment.CurrentDirectory + "/Dictionary/places.talritec")
+            OrgNames = New OtherCompound(Environment.CurrentDirectory + "/Dictionary/organizations.talritec")
+            RomanNames = New OtherCompound(Environment.CurrentDirectory + "/Dictionary/romanNames.talritec")
 
             ' Under MAXIMUM_MATCHING, talritecCorpus stays Nothing, so code that uses it must
             ' first know which algorithm was chosen.

@@ -40,8 +40,8 @@ Public Class TALRITECCorpus
             Dim ArrStr() As String
 
             'Load HashTable Index for Bigram
-            CurrentPath = Environment.CurrentDirectory() + "\Bigram"
-            sr = New StreamReader(CurrentPath + "\Index.talritec")
+            CurrentPath = Environment.CurrentDirectory() + "/Bigram"
+            sr = New StreamReader(CurrentPath + "/Index.talritec")
 
             HTIndex = New Collections.Hashtable
 
@@ -71,7 +71,7 @@ Public Class TALRITECCorpus
             sr.Close()
 
             Dim TotalIndex As Integer = -1
-            fsMap = New FileStream(CurrentPath + "\Map.talritec", FileMode.Open)
+            fsMap = New FileStream(CurrentPath + "/Map.talritec", FileMode.Open)
             brMap = New BinaryReader(fsMap)
 
             ' This first pass only counts the 12-byte records to size MapSet. TotalIndex starts at
@@ -89,7 +89,7 @@ Public Class TALRITECCorpus
 
             'Load Map Corpus 
             ReDim MapSet(TotalIndex) 'Define Size of Map
-            fsMap = New FileStream(CurrentPath + "\Map.talritec", FileMode.Open)
+            fsMap = New FileStream(CurrentPath + "/Map.talritec", FileMode.Open)
             brMap = New BinaryReader(fsMap)
             j = -1
             ' The second pass fills the records in file order, and GetFileName's binary search
@@ -113,7 +113,7 @@ Public Class TALRITECCorpus
             ' A word not in the index gives 0 rather than an error.
             If Not HTIndex.Contains(Wn_1) Then
                 Return 0
-            Else : Return CInt(HTIndex.Item(Wn_1)(2))
+            Else : Return CInt(HTIndex.Item(Wn_1)(1))
             End If
         Catch e As Exception
             Throw New Exception(e.Message)
@@ -124,7 +124,7 @@ Public Class TALRITECCorpus
         Try
             If Not HTIndex.Contains(Wn_1) Then
                 Return 0
-            Else : Return CInt(HTIndex.Item(Wn_1)(1))
+            Else : Return CInt(HTIndex.Item(Wn_1)(2))
             End If
         Catch e As Exception
             Throw New Exception(e.Message)
@@ -157,7 +157,7 @@ Public Class TALRITECCorpus
                 Return 0
             End If
 
-            fsInd = New FileStream(CurrentPath & "\" & FNum & ".talritec", FileMode.Open)
+            fsInd = New FileStream(CurrentPath & "/" & FNum & ".talritec", FileMode.Open)
             brInd = New BinaryReader(fsInd)
             While brInd.PeekChar <> -1
                 ' Example: with stored records (5,8,2) and (5,9,3) and words numbered 5 and 9, the
