@@ -35,7 +35,7 @@ Public Class KhmerDictionary
         ' rather than merging with them.
         khDicts = New Hashtable
         Dim strTemp As String = ""
-        Dim fs As StreamReader
+        Dim fs As StreamReader = Nothing
 
         Try
 
@@ -69,14 +69,14 @@ Public Class KhmerDictionary
 
                     End If
                 Loop While Not strTemp Is Nothing
-
-                fs.Close()
             Else
                 Throw New Exception("NOT TALRITEC FILE : The file < " + filename + "> might have been changed. Please check again!!!")
             End If
         Catch ex As Exception
 
             Throw New Exception(ex.Message)
+        Finally
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -223,6 +223,7 @@ Public Class KhmerDictionary
                     Exit Do
                 End If
             Loop While (Not strTemp Is Nothing)
+            fs.Close()
 
             ' True only when the loop left through Exit Do; reaching end of file leaves strTemp as
             ' Nothing and gives False.

@@ -8,11 +8,12 @@ Public Class OtherCompound
     Public list As Hashtable
     Public Sub New(ByVal filename As String)
         Dim strText As String = ""
+        Dim fs As StreamReader = Nothing
 
         list = New Hashtable
         Try
             If checkHeader(filename) Then
-                Dim fs As StreamReader = File.OpenText(filename)
+                fs = File.OpenText(filename)
                 strText = ""
                 Do
                     strText = fs.ReadLine
@@ -26,14 +27,14 @@ Public Class OtherCompound
                         list.Add(strText.Trim, True)
                     End If
                 Loop While Not strText Is Nothing
-
-                fs.Close()
             Else
                 Throw New Exception("NOT TALRITEC FILE : The file < " + filename + "> might have been changed. Please check again!!!")
             End If
         Catch ex As Exception
 
             Throw New Exception(ex.Message)
+        Finally
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
     'check weather a file is our talritec file
@@ -50,6 +51,7 @@ Public Class OtherCompound
                     Exit Do
                 End If
             Loop While (Not strTemp Is Nothing)
+            fs.Close()
 
             If Not strTemp Is Nothing AndAlso strTemp <> "" AndAlso strTemp.Trim = "# Author : TordeTec Cambodia" Then
                 Return True
