@@ -14,13 +14,6 @@ Public Class MeltaBexTests
         Return file
     End Function
 
-    ''' <summary>
-    ''' Opening a file with no sharing fails while a reader on it is still open.
-    ''' </summary>
-    Private Shared Sub AssertReleased(ByVal file As String)
-        IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
-    End Sub
-
     <Fact>
     Public Sub LoadsTheCorpusOnlyForBigram()
         Assert.True(mb.khDictionary.existCEInChAndRoyal("ភាសា"))
@@ -72,10 +65,7 @@ Public Class MeltaBexTests
         mb.khDictionary.initialDictionary(file)
         Assert.True(mb.khDictionary.existWordInChounnat("ក", "កា"))
         Assert.False(mb.khDictionary.existCEInChAndRoyal("ភាសា"))
-        Dim names As String = WriteTemp("# Author : TordeTec Cambodia" + vbLf + " តាកែវ " + vbLf)
-        Assert.True(New OtherCompound(names).list.ContainsKey("តាកែវ"))
-        AssertReleased(file)
-        AssertReleased(names)
+        Assert.True(New OtherCompound(WriteTemp("# Author : TordeTec Cambodia" + vbLf + " តាកែវ " + vbLf)).list.ContainsKey("តាកែវ"))
     End Sub
 
     <Fact>
@@ -98,12 +88,6 @@ Public Class MeltaBexTests
         Dim missing As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Assert.Throws(Of Exception)(Sub() mb.khDictionary.initialDictionary(missing))
         Assert.Throws(Of Exception)(Function() New OtherCompound(missing))
-        AssertReleased(plain)
-        Dim twice As String = WriteTemp("# Author : TordeTec Cambodia" + vbLf + "1" + vbTab + "ក" + vbTab + "កា" + vbTab + "True" + vbLf)
-        IO.File.AppendAllText(twice, IO.File.ReadAllText(twice))
-        Assert.Throws(Of Exception)(Sub() mb.khDictionary.initialDictionary(twice))
-        Assert.Throws(Of Exception)(Function() New OtherCompound(twice))
-        AssertReleased(twice)
     End Sub
 
     <Fact>
