@@ -137,22 +137,22 @@ Public Class TALRITECCorpus
     ''' word number, count.
     ''' </summary>
     Public Function getBigramCount(ByVal Wn_1 As String, ByVal Wn As String) As Integer
-        Dim FNum, SwNum1, SwNum2 As Integer
+        Dim FNum, IndWn_1, IndWn As Integer
         Dim brInd As BinaryReader
         Dim fsInd As FileStream
         Try
 
             If Not HTIndex.Contains(Wn_1) Then
                 Return 0
-            Else : SwNum1 = CInt(HTIndex.Item(Wn_1)(0))
+            Else : IndWn_1 = CInt(HTIndex.Item(Wn_1)(0))
             End If
 
             If Not HTIndex.Contains(Wn) Then
                 Return 0
-            Else : SwNum2 = CInt(HTIndex.Item(Wn)(0))
+            Else : IndWn = CInt(HTIndex.Item(Wn)(0))
             End If
 
-            FNum = GetFileName(SwNum1)
+            FNum = GetFileName(IndWn_1)
             If FNum = -1 Then
                 Return 0
             End If
@@ -163,8 +163,8 @@ Public Class TALRITECCorpus
                 ' Example: with stored records (5,8,2) and (5,9,3) and words numbered 5 and 9, the
                 ' first record matches 5 but not 8, so its count is skipped; the second record
                 ' returns 3.
-                If brInd.ReadInt32 = SwNum1 Then
-                    If brInd.ReadInt32 = SwNum2 Then
+                If brInd.ReadInt32 = IndWn_1 Then
+                    If brInd.ReadInt32 = IndWn Then
                         Dim count As Integer = brInd.ReadInt32()
                         brInd.Close()
                         fsInd.Close()
