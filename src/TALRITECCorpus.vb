@@ -34,7 +34,7 @@ Public Class TALRITECCorpus
             Dim brMap As BinaryReader
             Dim sr As StreamReader
 
-            Dim Vocabulary(2) As Integer
+            Dim SubIndex(2) As Integer
 
             Dim j As Integer
             Dim ArrStr() As String
@@ -58,14 +58,14 @@ Public Class TALRITECCorpus
             While sr.Peek >= 0
                 ArrStr = sr.ReadLine.Split(vbTab)
 
-                Vocabulary(0) = CInt(ArrStr(1))
-                Vocabulary(1) = CInt(ArrStr(2))
-                Vocabulary(2) = CInt(ArrStr(3))
+                SubIndex(0) = CInt(ArrStr(1))
+                SubIndex(1) = CInt(ArrStr(2))
+                SubIndex(2) = CInt(ArrStr(3))
 
-                HTIndex.Add(ArrStr(0), Vocabulary)
+                HTIndex.Add(ArrStr(0), SubIndex)
                 ' A new array is needed per line because the table stores the array reference;
                 ' reusing one array would make every key share the last line's numbers.
-                Vocabulary = New Int32(2) {}
+                SubIndex = New Int32(2) {}
             End While
 
             sr.Close()
